@@ -103,6 +103,10 @@ Public Class MailSender
             mailClient.Send(mailMsg)
         Catch ex As Exception
             Throw ex
+        Finally
+            ' The attachment holds the file open until it is disposed, and the next alert writes the
+            ' same file; Mono's MailMessage.Dispose leaves attachments open.
+            mailMsg.Attachments.Dispose()
         End Try
     End Sub
 End Class
