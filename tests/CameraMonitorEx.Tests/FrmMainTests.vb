@@ -1,13 +1,15 @@
 ''' <summary>
 ''' Drives frmMain as the program starts it, with the camera stand-in watching a folder of its own.
-''' Modal boxes are answered by a timer that closes them and keeps their captions.
+''' Modal boxes are answered by a timer that keeps their captions and closes them, or hands them to
+''' m_fill where a test has set it.
 ''' </summary>
-Public Class FrmMainTests
+Partial Public Class FrmMainTests
     Implements IDisposable
 
     Private m_folder As String = Path.Combine(Path.GetTempPath(), "camera-" & Guid.NewGuid().ToString("N"))
     Private m_form As frmMain
     Private m_boxes As New List(Of String)
+    Private m_fill As Action(Of Form)
     Private WithEvents m_answer As New Timer() With {.Interval = 50}
 
     Public Sub New()
@@ -16,6 +18,7 @@ Public Class FrmMainTests
         info.provID = "CaoProv.Samples.Camera"
         info.provMachine = ""
         info.provParam = "Dir=" & m_folder
+        MailSender.GetInstance().sendFlag = False
         Directory.CreateDirectory(m_folder)
         m_form = New frmMain()
         m_form.Show()
@@ -32,7 +35,7 @@ Public Class FrmMainTests
         For Each box As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If box IsNot m_form AndAlso box.Visible Then
                 m_boxes.Add(box.Text)
-                box.Close()
+                If m_fill Is Nothing Then box.Close() Else m_fill(box)
             End If
         Next
     End Sub
@@ -141,6 +144,101 @@ Public Class FrmMainTests
         Snap("next.bmp", Picture(20))
         Pump(600)
         Assert.Equal(1, Events())
+    End Sub
+
+End Class
+
+''' <summary>Mail alerts through the SMTP server on this machine, which keeps messages in $MAILDIR.</summary>
+Partial Public Class FrmMainTests
+
+    Private m_address As String
+
+    ''' <summary>Makes the mail settings through 設定 > メール, as a user does, with a new address.</summary>
+    Private Sub SetMail(ByVal server As String, ByVal attach As Boolean)
+        m_address = "watch-" & Guid.NewGuid().ToString("N") & "@camera.example"
+        m_fill = Sub(box)
+                     Dim dialog As frmMailSetting = DirectCast(box, frmMailSetting)
+                     dialog.chkMail.Checked = True
+                     dialog.txtSMTP.Text = server
+                     dialog.txtTo.Text = m_address
+                     dialog.chkAttach.Checked = attach
+                     dialog.btnOK.PerformClick()
+                 End Sub
+        m_form.menuMailSetting.PerformClick()
+        m_fill = Nothing
+        m_boxes.Clear()
+    End Sub
+
+    ''' <summary>The decoded base64 parts, text first, of the one message delivered to m_address.</summary>
+    Private Function Delivered() As List(Of Byte())
+        Dim found As String() = Directory.GetFiles(Path.Combine(Environment.GetEnvironmentVariable("MAILDIR"), "new")) _
+            .Select(Function(f) File.ReadAllText(f)).Where(Function(t) t.Contains("X-RcptTo: " & m_address)).ToArray()
+        Assert.Single(found)
+        Assert.Contains("Subject: =?utf-8?Q?" & String.Concat(Text.Encoding.UTF8.GetBytes("異常発生").Select(Function(b) "=" & b.ToString("X2"))) & "?=", found(0))
+        Dim blocks As String() = found(0).Replace(vbCr, "").Split({vbLf & vbLf}, StringSplitOptions.None)
+        Return Enumerable.Range(1, blocks.Length - 1).Where(Function(i) blocks(i - 1).ToLower().Contains("transfer-encoding: base64")) _
+            .Select(Function(i) Convert.FromBase64String(blocks(i))).ToList()
+    End Function
+
+    <Fact>
+    Public Sub MailAlertCarriesSubjectAndEventTimeAndReleasesMonitoring()
+        SetMail("localhost", False)
+        Assert.True(Started())
+        Dim before As Date = Now.AddSeconds(-1)
+        Snap("alert.bmp", Picture(20))
+        Assert.True(WaitFor(Function() m_form.btnStart.Enabled))
+        Assert.Equal("メールを送信しました", m_form.stsBar.Panels(0).Text)
+        Assert.Equal({"実行結果"}, m_boxes)
+        Dim parts As List(Of Byte()) = Delivered()
+        Assert.Single(parts)
+        Dim body As String = Text.Encoding.UTF8.GetString(parts(0))
+        Assert.EndsWith("に異変が生じました", body)
+        Dim time As Date = CDate(body.Replace("に異変が生じました", ""))
+        Assert.InRange(time, before, Now)
+    End Sub
+
+    <Fact>
+    Public Sub MailAlertAttachesTheLatestPicture()
+        Dim last As Byte() = Nothing
+        ' The smaller picture comes last, so that leftovers of the larger one would show.
+        For Each width As Integer In {40, 10}
+            SetMail("localhost", True)
+            Assert.True(Started())
+            last = Picture(width)
+            Snap(width & ".bmp", last)
+            Assert.True(WaitFor(Function() m_form.btnStart.Enabled))
+        Next
+        Assert.Equal(last, Delivered()(1))
+    End Sub
+
+    <Fact>
+    Public Sub MailServerThatRefusesShowsFailure()
+        SetMail("127.0.0.2", False)
+        Assert.True(Started())
+        Snap("alert.bmp", Picture(20))
+        Assert.True(WaitFor(Function() m_form.btnStart.Enabled))
+        Assert.Equal("メール送信に失敗しました", m_form.stsBar.Panels(0).Text)
+        Assert.Equal({"警告"}, m_boxes)
+    End Sub
+
+    <Fact>
+    Public Sub MailSettingsCheckBoxTogglesFieldsAndCancelKeepsSettings()
+        Dim enabled As New List(Of Boolean)
+        m_fill = Sub(box)
+                     Dim dialog As frmMailSetting = DirectCast(box, frmMailSetting)
+                     For Each check As Boolean In {True, False}
+                         enabled.Add(dialog.txtSMTP.Enabled Or dialog.txtFrom.Enabled Or dialog.txtTo.Enabled Or dialog.chkAttach.Enabled)
+                         dialog.chkMail.Checked = check
+                     Next
+                     enabled.Add(dialog.txtSMTP.Enabled And dialog.txtFrom.Enabled And dialog.txtTo.Enabled And dialog.chkAttach.Enabled)
+                     dialog.chkMail.Checked = True
+                     dialog.txtSMTP.Text = "changed.example"
+                     dialog.btnCancel.PerformClick()
+                 End Sub
+        m_form.menuMailSetting.PerformClick()
+        Assert.Equal({False, True, False}, enabled)
+        Assert.False(MailSender.GetInstance().sendFlag)
+        Assert.NotEqual("changed.example", MailSender.GetInstance().SMTPServer)
     End Sub
 
 End Class
