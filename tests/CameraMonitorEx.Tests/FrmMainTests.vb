@@ -72,7 +72,7 @@ Partial Public Class FrmMainTests
     End Function
 
     Private Function Events() As Integer
-        Return (m_form.txtLog.Text.Length - m_form.txtLog.Text.Replace("イベントが発生しました", "").Length) \ "イベントが発生しました".Length
+        Return Text.RegularExpressions.Regex.Matches(m_form.txtLog.Text, "イベントが発生しました").Count
     End Function
 
     <Fact>
@@ -239,6 +239,118 @@ Partial Public Class FrmMainTests
         Assert.Equal({False, True, False}, enabled)
         Assert.False(MailSender.GetInstance().sendFlag)
         Assert.NotEqual("changed.example", MailSender.GetInstance().SMTPServer)
+    End Sub
+
+End Class
+
+''' <summary>Saving the picture and the log, clearing the log, provider settings and the version box.</summary>
+Partial Public Class FrmMainTests
+
+    ''' <summary>Chooses the menu and answers Mono's save dialog with the name; other boxes are closed.</summary>
+    Private Function SaveThrough(ByVal menu As MenuItem, ByVal name As String) As String
+        Dim saved As String = Path.Combine(Directory.CreateDirectory(Path.Combine(m_folder, "saved")).FullName, name)
+        m_fill = Sub(box)
+                     If box.Text <> "Save As" Then
+                         box.Close()
+                         Return
+                     End If
+                     Dim controls As IEnumerable(Of Control) = box.Controls.Cast(Of Control)()
+                     controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = saved
+                     controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+                 End Sub
+        menu.PerformClick()
+        m_fill = Nothing
+        Return saved
+    End Function
+
+    <Fact>
+    Public Sub SavePictureWritesTheShownPicturesBytes()
+        Assert.True(Started())
+        Dim bytes As Byte() = Picture(30)
+        Snap("shown.bmp", bytes)
+        Assert.True(WaitFor(Function() Events() = 1))
+        Assert.Equal(bytes, File.ReadAllBytes(SaveThrough(m_form.menuPictureSave, "shown.bmp")))
+        Assert.Equal("画像ファイルを保存しました", m_form.stsBar.Panels(0).Text)
+    End Sub
+
+    <Fact>
+    Public Sub SavePictureWarnsOnOtherExtensionAndBeforeAnyPicture()
+        Assert.False(File.Exists(SaveThrough(m_form.menuPictureSave, "shown.png")))
+        Assert.Empty(File.ReadAllBytes(SaveThrough(m_form.menuPictureSave, "none.bmp")))
+        Assert.Equal({"Save As", "警告", "Save As", "警告"}, m_boxes)
+    End Sub
+
+    <Fact>
+    Public Sub SaveLogWritesTheLogText()
+        Assert.True(Started())
+        Assert.Equal(m_form.txtLog.Text, File.ReadAllText(SaveThrough(m_form.menuLogSave, "log.txt"), Text.Encoding.Default))
+        Assert.Equal("ログファイルを保存しました", m_form.stsBar.Panels(0).Text)
+    End Sub
+
+    <Fact>
+    Public Sub SaveLogWarnsOnOtherExtensionAndEmptyLog()
+        Assert.False(File.Exists(SaveThrough(m_form.menuLogSave, "log.csv")))
+        m_form.btnClear.PerformClick()
+        Assert.Empty(File.ReadAllText(SaveThrough(m_form.menuLogSave, "empty.txt")))
+        Assert.Equal({"Save As", "警告", "Save As", "警告"}, m_boxes)
+    End Sub
+
+    <Fact>
+    Public Sub ClearLogEmptiesItAndTheNextEntryStartsAFreshLog()
+        m_form.btnClear.PerformClick()
+        Assert.Equal("", m_form.txtLog.Text)
+        Assert.True(Started())
+        Assert.DoesNotContain("CAOエンジンを生成しました", m_form.txtLog.Text)
+        Assert.Contains("プロバイダに接続しました", m_form.txtLog.Text)
+    End Sub
+
+    ''' <summary>Opens 設定 > プロバイダ, keeps what it shows, types the values and presses the button.</summary>
+    Private Function SetProvider(ByVal values As String(), ByVal ok As Boolean) As String()
+        Dim shown As String() = Nothing
+        m_fill = Sub(box)
+                     Dim dialog As frmProviderSetting = DirectCast(box, frmProviderSetting)
+                     Dim fields As TextBox() = {dialog.txtProvName, dialog.txtProvID, dialog.txtProvMachine, dialog.txtProvOption}
+                     shown = fields.Select(Function(f) f.Text).ToArray()
+                     For i As Integer = 0 To 3
+                         fields(i).Text = values(i)
+                     Next
+                     If ok Then dialog.btnOK.PerformClick() Else dialog.btnCancel.PerformClick()
+                 End Sub
+        m_form.menuProviderSetting.PerformClick()
+        m_fill = Nothing
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub ProviderSettingsShowTheSharedInfoAndOkStoresItForTheNextStart()
+        Dim other As String = Directory.CreateDirectory(Path.Combine(m_folder, "other")).FullName
+        Dim typed As String() = {" camera2 ", "CaoProv.Samples.Camera", "localhost", "Dir=" & other}
+        Assert.Equal({"camera", "CaoProv.Samples.Camera", "", "Dir=" & m_folder}, SetProvider(typed, True))
+        Dim info As ProviderInfo = ProviderInfo.GetInstance()
+        Assert.Equal(typed, {info.provName, info.provID, info.provMachine, info.provParam})
+        Assert.True(Started())
+        File.WriteAllBytes(Path.Combine(other, "other.bmp"), Picture(20))
+        Assert.True(WaitFor(Function() m_form.txtLog.Text.Contains("other.bmp")))
+    End Sub
+
+    <Fact>
+    Public Sub ProviderSettingsCancelKeepsTheSharedInfo()
+        SetProvider({"x", "y", "z", "w"}, False)
+        Dim info As ProviderInfo = ProviderInfo.GetInstance()
+        Assert.Equal({"camera", "CaoProv.Samples.Camera", "", "Dir=" & m_folder}, {info.provName, info.provID, info.provMachine, info.provParam})
+    End Sub
+
+    <Fact>
+    Public Sub VersionBoxShowsTheVersion()
+        Dim text As String = Nothing
+        m_fill = Sub(box)
+                     ' Mono's message box keeps its text in this field.
+                     text = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                     box.Close()
+                 End Sub
+        m_form.menuVersion.PerformClick()
+        Assert.Equal({"遠隔監視システムのバージョン情報"}, m_boxes)
+        Assert.StartsWith("遠隔監視システム Version 1.0.0", text)
     End Sub
 
 End Class
