@@ -105,8 +105,9 @@ Public Class MailSender
             Throw ex
         Finally
             ' The attachment holds the file open until it is disposed, and the next alert writes the
-            ' same file; Mono's MailMessage.Dispose leaves attachments open.
+            ' same file; Mono's MailMessage.Dispose leaves attachments open, so both are disposed.
             mailMsg.Attachments.Dispose()
+            mailMsg.Dispose()
         End Try
     End Sub
 End Class

@@ -213,12 +213,14 @@ Partial Public Class FrmMainTests
 
     <Fact>
     Public Sub MailServerThatRefusesShowsFailure()
-        SetMail("127.0.0.2", False)
+        SetMail("127.0.0.2", True)
         Assert.True(Started())
         Snap("alert.bmp", Picture(20))
         Assert.True(WaitFor(Function() m_form.btnStart.Enabled))
         Assert.Equal("メール送信に失敗しました", m_form.stsBar.Panels(0).Text)
         Assert.Equal({"警告"}, m_boxes)
+        ' The failed send has let go of the attachment, so the next alert can write it again.
+        File.WriteAllBytes(Path.Combine(System.Windows.Forms.Application.StartupPath, "Temp.bmp"), Picture(20))
     End Sub
 
     <Fact>
