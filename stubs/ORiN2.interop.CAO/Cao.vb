@@ -140,19 +140,14 @@ Namespace ORiN2.interop.CAO
 
         Private m_ctrl As CaoController
         Private m_name As String
-        Private m_value As Object
 
         Friend Sub New(ByVal ctrl As CaoController, ByVal name As String)
             m_ctrl = ctrl
             m_name = name
         End Sub
 
-        Public Property Value() As Object
-            Get
-                Return m_value
-            End Get
+        Public WriteOnly Property Value() As Object
             Set(ByVal value As Object)
-                m_value = value
                 m_ctrl.LastValue = m_name & "=" & CStr(value)
             End Set
         End Property
